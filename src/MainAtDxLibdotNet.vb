@@ -62,15 +62,88 @@ Module MainAtDxLibdotNet
 
 #Region "モジュール化"
 
+    Private Sub LoadModule()
+        If oFPS Is Nothing Then
+            hTitle = LoadGraph("img\title.png")
+            hMyChara = LoadGraph("img\mychara.png")
+            hSeed = LoadGraph("img\seed.png")
+            For i = 0 To 2
+                hFlower(i) = LoadGraph("img\flower" & i & ".png")
+            Next
+            hsBGM = LoadSoundMem("snd\bgm.wav")
+            hsBang = LoadSoundMem("snd\bang.wav")
+            PlaySoundMem(hsBGM, DX_PLAYTYPE_LOOP)
+
+            oFPS = New FPSControl.FPSCtrl
+        End If
+
+        oFPS.Wait(60)
+    End Sub
+
+    Private Sub TitleModule()
+        DrawGraph(0, 0, hTitle, DTRUE)
+
+        If PushSpace() = DTRUE Then Func = FUNC_PLAYINIT
+        If CheckHitKey(KEY_INPUT_ESCAPE) = 1 Then Func = FUNC_QUIT
+    End Sub
+
     Private Sub PlayInit()
         '変数初期化（再プレイ対応)
         vTime = 0
         vPopTime = 0
         vPush = 0
+        oMyChara = New MyChara((SCREEN_W - 32) \ 2, SCREEN_H - 32)
+        Array.Clear(oFlower) : Array.Clear(oSeed)
         '変数初期化（再プレイ非対応)
 
         Func = 200
     End Sub
+
+    Private Sub MainModule()
+        vTime += 1
+        vPopTime += 1
+        If vPopTime >= 30 Then
+            vPopTime = 0
+            FlowerPop(GetRand(SCREEN_W - 32), GetRand(SCREEN_H - 32))
+        End If
+
+        oMyChara.MoveEx()
+        FlowerMain()
+        SeedMain()
+        oMyChara.Draw()
+
+        '当たり判定
+        For Each oS In oSeed
+            If oS IsNot Nothing AndAlso oS.X < oMyChara.X + oMyChara.Width AndAlso oMyChara.X < oS.X + oS.Width _
+                AndAlso oS.Y < oMyChara.Y + oMyChara.Height AndAlso oMyChara.Y < oS.Y + oS.Height Then
+                Func = FUNC_GAMEOVER
+            End If
+        Next
+    End Sub
+
+    Private Sub GameOverMotule()
+        FlowerDraw()
+        SeedDraw()
+        oMyChara.Draw()
+        DrawString(270, 220, "GAME OVER", GetColor(255, 255, 255))
+        DrawString(270, 240, vTime \ 60 & " SEC", GetColor(255, 255, 255))
+
+        If PushSpace() = DTRUE Then Func = FUNC_TITLE
+    End Sub
+
+    ''' <summary>
+    ''' Returns DTRUE only on the frame that SPACE is pressed: vPush holds it until it is let go.
+    ''' </summary>
+    Private Function PushSpace() As Integer
+        If CheckHitKey(KEY_INPUT_SPACE) = 0 Then
+            vPush = DFALSE
+        ElseIf vPush = DFALSE Then
+            vPush = DTRUE
+            Return DTRUE
+        End If
+
+        Return DFALSE
+    End Function
 
 #End Region
 
