@@ -50,10 +50,11 @@ Namespace DxLibDLL
         End Function
 
         Public Function LoadGraph(pFile As String) As Integer
-            If Not File.Exists(LocalPath(pFile)) Then Return -1
-            Using oStream = File.OpenRead(LocalPath(pFile))
+            Dim vPath = LocalPath(pFile)
+            If Not File.Exists(vPath) Then Return -1
+            Using oStream = File.OpenRead(vPath)
                 Dim vInfo = ImageInfo.FromStream(oStream).Value
-                fGraphs.Add((Path.GetFileName(LocalPath(pFile)), vInfo.Width, vInfo.Height))
+                fGraphs.Add((Path.GetFileName(vPath), vInfo.Width, vInfo.Height))
             End Using
             Return fGraphs.Count
         End Function
@@ -86,8 +87,9 @@ Namespace DxLibDLL
         End Sub
 
         Public Function LoadSoundMem(pFile As String) As Integer
-            If Not File.Exists(LocalPath(pFile)) Then Return -1
-            fSounds.Add(Path.GetFileName(LocalPath(pFile)))
+            Dim vPath = LocalPath(pFile)
+            If Not File.Exists(vPath) Then Return -1
+            fSounds.Add(Path.GetFileName(vPath))
             Return fSounds.Count
         End Function
 
