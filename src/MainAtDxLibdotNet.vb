@@ -8,7 +8,7 @@ Module MainAtDxLibdotNet
         ' Window and graphics modes are set before DxLib_Init, because DxLib reads them at
         ' initialization.
         ChangeWindowMode(WindowMode)
-        SetGraphMode(640, 480, 16)
+        SetGraphMode(SCREEN_W, SCREEN_H, 16)
         SetMainWindowText(sTitle)
 
         'ここにDirectXの初期化関数を実装する。
@@ -21,7 +21,7 @@ Module MainAtDxLibdotNet
         ' everything it shows.
         SetDrawScreen(DX_SCREEN_BACK)
 
-        Func = 0
+        Func = FUNC_INIT
 #End Region
 
 #Region "モード管理"
@@ -32,8 +32,8 @@ Module MainAtDxLibdotNet
 #Region "処理"
             Select Case Func
                 Case FUNC_INIT
-                    ' This only forwards to FUNC_TITLE (100) on the first frame.
-                    Func = 100
+                    ' This only forwards to FUNC_TITLE on the first frame.
+                    Func = FUNC_TITLE
                 Case FUNC_TITLE
                     TitleModule()
                 Case FUNC_PLAYINIT
@@ -91,12 +91,12 @@ Module MainAtDxLibdotNet
         '変数初期化（再プレイ対応)
         vTime = 0
         vPopTime = 0
-        vPush = 0
+        vPush = DFALSE
         oMyChara = New MyChara((SCREEN_W - 32) \ 2, SCREEN_H - 32)
         Array.Clear(oFlower) : Array.Clear(oSeed)
         '変数初期化（再プレイ非対応)
 
-        Func = 200
+        Func = FUNC_MAIN
     End Sub
 
     Private Sub MainModule()

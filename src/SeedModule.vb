@@ -24,7 +24,7 @@ Module SeedModule
     End Sub
 
     Public Sub SeedMove()
-        For i = 0 To 1999
+        For i = 0 To SEEDS_MAX - 1
             If oSeed(i) IsNot Nothing Then
                 oSeed(i).MoveEx()
 
@@ -37,7 +37,7 @@ Module SeedModule
     End Sub
 
     Public Sub SeedDraw()
-        For i = 0 To 1999
+        For i = 0 To SEEDS_MAX - 1
             If oSeed(i) IsNot Nothing Then
                 oSeed(i).Draw()
             End If
@@ -47,15 +47,15 @@ Module SeedModule
 
 #Region "関数"
     ''' <summary>
-    ''' Returns the first free slot in 0 to 1999, or -1 when all are taken. Callers must check for
-    ''' -1.
+    ''' Returns the first free slot in 0 to SEEDS_MAX - 1, or -1 when all are taken. Callers must
+    ''' check for -1.
     ''' </summary>
     Public Function SeedID() As Integer
         Dim i, id As Integer
 
         id = -1
 
-        For i = 0 To 1999
+        For i = 0 To SEEDS_MAX - 1
             If oSeed(i) Is Nothing Then
                 id = i
                 Exit For

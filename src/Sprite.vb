@@ -27,9 +27,9 @@ Public Class Sprite
         fX += pVX : fY += pVY
 
         '補正
-        If fX < 0 Then
+        If fX < SCREEN_X Then
             If fHosei = DTRUE Then
-                fX = 0
+                fX = SCREEN_X
             Else
                 fOut = DTRUE
             End If

@@ -21,12 +21,12 @@ Module ValiableAndConstModule
     ''' <summary>
     ''' This holds 501 slots, 0 to 500.
     ''' </summary>
-    Public oFlower(500) As Flower   '配列変数　オブジェクトリスト
+    Public oFlower(FLOWERS_MAX) As Flower   '配列変数　オブジェクトリスト
     ''' <summary>
     ''' This holds 2001 slots, 0 to 2000. The seed loops only use 0 to 1999, which matches
     ''' SEEDS_MAX.
     ''' </summary>
-    Public oSeed(2000) As Seed   '配列変数　オブジェクトリスト
+    Public oSeed(SEEDS_MAX) As Seed   '配列変数　オブジェクトリスト
 
 
     '管理用
@@ -50,10 +50,6 @@ Module ValiableAndConstModule
 
     '働き
     Public Const FUNC_INIT As Integer = 0
-    ''' <summary>
-    ''' FUNC_INIT and PlayInit switch stages with the literals 100 and 200, so these values must
-    ''' stay in step with them.
-    ''' </summary>
     Public Const FUNC_TITLE As Integer = 100
     Public Const FUNC_PLAYINIT As Integer = 150
     Public Const FUNC_MAIN As Integer = 200
