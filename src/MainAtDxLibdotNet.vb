@@ -41,7 +41,7 @@ Module MainAtDxLibdotNet
                 Case FUNC_MAIN
                     MainModule()
                 Case FUNC_GAMEOVER
-                    GameOverMotule()
+                    GameOverModule()
                 Case FUNC_QUIT
                 ' Leaves before ScreenFlip, so this frame is never shown.
                 Exit Do
@@ -121,7 +121,7 @@ Module MainAtDxLibdotNet
         Next
     End Sub
 
-    Private Sub GameOverMotule()
+    Private Sub GameOverModule()
         FlowerDraw()
         SeedDraw()
         oMyChara.Draw()
