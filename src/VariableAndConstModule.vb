@@ -1,4 +1,4 @@
-Module ValiableAndConstModule
+Module VariableAndConstModule
 
 #Region "変数"
     '変数
